@@ -172,7 +172,7 @@ Module _4DS_SAVE
                                 ' then the group's Textura, written after the faces.
                                 BW.Write(File.Obj(j).DEF.Geometry.gFace(m).Kolv_face_v_grup)
 
-                                For x = 0 To File.Obj(j).DEF.Geometry.gFace(m).Kolv_face_v_grup - 1
+                                For x As Integer = 0 To File.Obj(j).DEF.Geometry.gFace(m).Kolv_face_v_grup - 1
 
                                     BW.Write(File.Obj(j).DEF.Geometry.gFace(m).Face(x).v1)
                                     BW.Write(File.Obj(j).DEF.Geometry.gFace(m).Face(x).v2)
@@ -217,7 +217,7 @@ Module _4DS_SAVE
 
                                         BW.Write(File.Obj(j).DEF.Geometry_load(ii).gFace(m).Kolv_face_v_grup)
 
-                                        For x = 0 To File.Obj(j).DEF.Geometry_load(ii).gFace(m).Kolv_face_v_grup - 1
+                                        For x As Integer = 0 To File.Obj(j).DEF.Geometry_load(ii).gFace(m).Kolv_face_v_grup - 1
 
                                             BW.Write(File.Obj(j).DEF.Geometry_load(ii).gFace(m).Face(x).v1)
                                             BW.Write(File.Obj(j).DEF.Geometry_load(ii).gFace(m).Face(x).v2)
@@ -332,7 +332,7 @@ Module _4DS_SAVE
 
                                 BW.Write(File.Obj(j).BBRD.Geometry.gFace(m).Kolv_face_v_grup)
 
-                                For x = 0 To File.Obj(j).BBRD.Geometry.gFace(m).Kolv_face_v_grup - 1
+                                For x As Integer = 0 To File.Obj(j).BBRD.Geometry.gFace(m).Kolv_face_v_grup - 1
 
                                     BW.Write(File.Obj(j).BBRD.Geometry.gFace(m).Face(x).v1)
                                     BW.Write(File.Obj(j).BBRD.Geometry.gFace(m).Face(x).v2)
@@ -382,7 +382,7 @@ Module _4DS_SAVE
 
                                         BW.Write(File.Obj(j).BBRD.Geometry_load(ii).gFace(m).Kolv_face_v_grup)
 
-                                        For x = 0 To File.Obj(j).BBRD.Geometry_load(ii).gFace(m).Kolv_face_v_grup - 1
+                                        For x As Integer = 0 To File.Obj(j).BBRD.Geometry_load(ii).gFace(m).Kolv_face_v_grup - 1
 
                                             BW.Write(File.Obj(j).BBRD.Geometry_load(ii).gFace(m).Face(x).v1)
                                             BW.Write(File.Obj(j).BBRD.Geometry_load(ii).gFace(m).Face(x).v2)
