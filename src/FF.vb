@@ -194,6 +194,8 @@ Public Class FF
             If Len(s) > 0 Then
                 DS.Obj(X).Imya2 = s
                 ListBox1.Items(X) = DS.Obj(X).Imya & "." & s
+            Else
+                ListBox1.Items(X) = DS.Obj(X).Imya
             End If
         End If
         'change in file
