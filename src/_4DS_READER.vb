@@ -355,7 +355,7 @@ Module _4DS_READER
                                         s.Obj(i0).DEF.Geometry_load(i1).sLoad = BinReader.ReadSingle()
                                         ' Extra levels start with sLoad and have no bLoad byte of
                                         ' their own, so Geometry_load(i1).bLoad stays 0.
-                                        s.Obj(i0).DEF.Geometry_load(i1).KolvVertex = BinReader.ReadInt16()
+                                        s.Obj(i0).DEF.Geometry_load(i1).KolvVertex = BinReader.ReadUInt16()
                                         ReDim s.Obj(i0).DEF.Geometry_load(i1).Vertex(s.Obj(i0).DEF.Geometry_load(i1).KolvVertex)
                                         For i2 = 0 To (s.Obj(i0).DEF.Geometry_load(i1).KolvVertex - 1)
                                             s.Obj(i0).DEF.Geometry_load(i1).Vertex(i2).X = BinReader.ReadSingle()
@@ -405,7 +405,7 @@ Module _4DS_READER
                             s.Obj(i0).GLOW.kolv_sec = BinReader.ReadByte()
                             ReDim s.Obj(i0).GLOW.sector(s.Obj(i0).GLOW.kolv_sec)
                             ' Each sector is a Single and an Int16, 6 bytes.
-                            For iSec As Byte = 0 To (s.Obj(i0).GLOW.kolv_sec - 1)
+                            For iSec As Integer = 0 To (s.Obj(i0).GLOW.kolv_sec - 1)
                                 s.Obj(i0).GLOW.sector(iSec).rasstoyanie = BinReader.ReadSingle()
                                 s.Obj(i0).GLOW.sector(iSec).nomer_textur = BinReader.ReadInt16()
                             Next
@@ -433,7 +433,7 @@ Module _4DS_READER
                             If s.Obj(i0).BBRD.Scopy = 0 Then
                                 s.Obj(i0).BBRD.Geometry.bLoad = BinReader.ReadByte()
                                 s.Obj(i0).BBRD.Geometry.sLoad = BinReader.ReadSingle()
-                                s.Obj(i0).BBRD.Geometry.KolvVertex = BinReader.ReadInt16()
+                                s.Obj(i0).BBRD.Geometry.KolvVertex = BinReader.ReadUInt16()
                                 ReDim s.Obj(i0).BBRD.Geometry.Vertex(s.Obj(i0).BBRD.Geometry.KolvVertex)
                                 For i1 = 0 To (s.Obj(i0).BBRD.Geometry.KolvVertex - 1)
                                     s.Obj(i0).BBRD.Geometry.Vertex(i1).X = BinReader.ReadSingle()
@@ -461,7 +461,7 @@ Module _4DS_READER
                                     ReDim s.Obj(i0).BBRD.Geometry_load(0 To s.Obj(i0).BBRD.Geometry.bLoad - 1)
                                     For i1 = 0 To (s.Obj(i0).BBRD.Geometry.bLoad - 2)
                                         s.Obj(i0).BBRD.Geometry_load(i1).sLoad = BinReader.ReadSingle()
-                                        s.Obj(i0).BBRD.Geometry_load(i1).KolvVertex = BinReader.ReadInt16()
+                                        s.Obj(i0).BBRD.Geometry_load(i1).KolvVertex = BinReader.ReadUInt16()
                                         ReDim s.Obj(i0).BBRD.Geometry_load(i1).Vertex(s.Obj(i0).BBRD.Geometry_load(i1).KolvVertex)
                                         For i2 = 0 To (s.Obj(i0).BBRD.Geometry_load(i1).KolvVertex - 1)
                                             s.Obj(i0).BBRD.Geometry_load(i1).Vertex(i2).X = BinReader.ReadSingle()
@@ -644,7 +644,7 @@ Module _4DS_READER
                                 s.Obj(i0).LIGHT.okna(i1).rZ = BinReader.ReadSingle()
                                 s.Obj(i0).LIGHT.okna(i1).F = BinReader.ReadSingle()
                                 ReDim s.Obj(i0).LIGHT.okna(i1).krainie_tochki(s.Obj(i0).LIGHT.okna(i1).kolv_tochek)
-                                For iTch As Byte = 0 To (s.Obj(i0).LIGHT.okna(i1).kolv_tochek - 1)
+                                For iTch As Integer = 0 To (s.Obj(i0).LIGHT.okna(i1).kolv_tochek - 1)
                                     s.Obj(i0).LIGHT.okna(i1).krainie_tochki(iTch).X = BinReader.ReadSingle()
                                     s.Obj(i0).LIGHT.okna(i1).krainie_tochki(iTch).Y = BinReader.ReadSingle()
                                     s.Obj(i0).LIGHT.okna(i1).krainie_tochki(iTch).Z = BinReader.ReadSingle()

@@ -267,7 +267,7 @@ Module _4DS_SAVE
 
                         BW.Write(File.Obj(j).GLOW.kolv_sec)
 
-                        For i As Byte = 0 To File.Obj(j).GLOW.kolv_sec - 1
+                        For i As Integer = 0 To File.Obj(j).GLOW.kolv_sec - 1
                             BW.Write(File.Obj(j).GLOW.sector(i).rasstoyanie)
                             BW.Write(File.Obj(j).GLOW.sector(i).nomer_textur)
                         Next
@@ -588,7 +588,7 @@ Module _4DS_SAVE
                             BW.Write(File.Obj(j).LIGHT.okna(i).F)
 
 
-                            For ii As Byte = 0 To File.Obj(j).LIGHT.okna(i).kolv_tochek - 1
+                            For ii As Integer = 0 To File.Obj(j).LIGHT.okna(i).kolv_tochek - 1
 
                                 BW.Write(File.Obj(j).LIGHT.okna(i).krainie_tochki(ii).X)
                                 BW.Write(File.Obj(j).LIGHT.okna(i).krainie_tochki(ii).Y)
@@ -611,6 +611,7 @@ Module _4DS_SAVE
             BW.Write(File.specB)
             ' Closing the stream flushes its buffered bytes to disk.
             writer.Close()
+            Return True
         Finally
             ' Releases the file handle even when a write throws. Disposing an already closed
             ' FileStream does nothing.

@@ -40,8 +40,9 @@ Friend Class Build4DS
         Next
     End Sub
 
-    ' Файл со всеми видами объектов и материалами с необязательными блоками и без них.
-    Shared Function AllKinds() As String
+    ' Файл со всеми видами объектов и материалами с необязательными блоками и без них;
+    ' у свечения sectors секторов, у окон светового сектора 0 и 1 точка.
+    Shared Function AllKinds(Optional ByVal sectors As Byte = 2) As String
         Dim b As New Build4DS(3)
         b.Material(0, 0, "plain.bmp")
         b.Material(8, 0, "refl.bmp")
@@ -53,7 +54,8 @@ Friend Class Build4DS
         b.Obj(6, 0, "dum", "")
         For v = 1 To 6 : b.W.Write(CSng(v)) : Next
         b.Obj(1, 6, "sun", "")
-        b.W.Write(CByte(2)) : b.W.Write(0.5F) : b.W.Write(CShort(1)) : b.W.Write(1.5F) : b.W.Write(CShort(2))
+        b.W.Write(sectors)
+        For sec = 1 To sectors : b.W.Write(sec - 0.5F) : b.W.Write(CShort(sec)) : Next
         b.Obj(1, 8, "mir", "")
         For v = 1 To 30 : b.W.Write(CSng(v)) : Next
         b.Shape()
@@ -63,9 +65,9 @@ Friend Class Build4DS
         For v = 1 To 6 : b.W.Write(CSng(v)) : Next
         b.W.Write(CByte(2))
         For okno = 1 To 2
-            b.W.Write(CByte(okno + 1)) : b.W.Write(CByte(0)) : b.W.Write(New Byte() {1, 2, 3, 4, 5, 6, 7})
+            b.W.Write(CByte(okno - 1)) : b.W.Write(CByte(0)) : b.W.Write(New Byte() {1, 2, 3, 4, 5, 6, 7})
             For v = 1 To 5 : b.W.Write(CSng(v)) : Next
-            For v = 1 To (okno + 1) * 3 : b.W.Write(CSng(v)) : Next
+            For v = 1 To (okno - 1) * 3 : b.W.Write(CSng(v)) : Next
         Next
         Return b.Save()
     End Function

@@ -3,12 +3,13 @@ Imports Xunit
 Public Class FormatTests
     <Fact>
     Sub WriteGivesBackEveryObjectKindByteForByte()
-        Dim path = Build4DS.AllKinds()
-        Dim d As New _4DS_READER.FileData4DS
-        Assert.True(ReadFile4DS(path, d))
-        Dim copy = IO.Path.GetTempFileName()
-        Write4DS(copy, d, True)
-        Assert.Equal(IO.File.ReadAllBytes(path), IO.File.ReadAllBytes(copy))
+        For Each path In {Build4DS.AllKinds(), Build4DS.AllKinds(0)}
+            Dim d As New _4DS_READER.FileData4DS
+            Assert.True(ReadFile4DS(path, d))
+            Dim copy = IO.Path.GetTempFileName()
+            Assert.True(Write4DS(copy, d, True))
+            Assert.Equal(IO.File.ReadAllBytes(path), IO.File.ReadAllBytes(copy))
+        Next
     End Sub
 
     <Fact>
