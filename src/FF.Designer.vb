@@ -87,7 +87,7 @@ Partial Class FF
         '
         'opFile
         '
-        Me.opFile.FileName = "OpenFileDialog1"
+        Me.opFile.FileName = ""
         '
         'rb1
         '

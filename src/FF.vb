@@ -138,11 +138,9 @@ Public Class FF
 
 
     Private Sub ОткрытьToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ОткрытьToolStripMenuItem.Click
-        ' Cleared first so that cancelling the dialog leaves it empty and nothing is loaded.
-        opFile.FileName = ""
+        ' Cancelling the dialog loads nothing and keeps the opened file's name for the saves.
         opFile.Filter = "*.4ds|*.4ds"
-        opFile.ShowDialog()
-        If opFile.FileName <> "" Then
+        If opFile.ShowDialog() = DialogResult.OK Then
             ReadFile4DS(opFile.FileName, DS)
             Call gruz()
             'selected & active
@@ -190,12 +188,13 @@ Public Class FF
 
         If DS.Obj(X).Dl_Im_2 > 0 Then   'изменить имя №2
             s = InputBox("Введите подтип", "Изменение подтипа", DS.Obj(X).Imya2)
-            DS.Obj(X).Dl_Im_2 = Len(s)
+            ' An empty or cancelled entry keeps the subtype.
             If Len(s) > 0 Then
+                DS.Obj(X).Dl_Im_2 = Len(s)
                 DS.Obj(X).Imya2 = s
                 ListBox1.Items(X) = DS.Obj(X).Imya & "." & s
             Else
-                ListBox1.Items(X) = DS.Obj(X).Imya
+                ListBox1.Items(X) = DS.Obj(X).Imya & "." & DS.Obj(X).Imya2
             End If
         End If
         'change in file

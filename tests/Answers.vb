@@ -1,5 +1,5 @@
 ' Отвечает на модальные окна программы (диалог открытия, InputBox, MsgBox), как пользователь:
-' вписывает очередной ответ в поле ввода окна и жмёт его кнопку по умолчанию.
+' вписывает очередной ответ в поле ввода окна и жмёт его кнопку по умолчанию, а на ответ Nothing — кнопку отмены.
 Friend Class Answers
     Implements IDisposable
     Private ReadOnly t As New Timer With {.Interval = 50}
@@ -18,6 +18,7 @@ Friend Class Answers
                 Seen.Add(fo.GetType().Name)
                 Dim field = fo.Controls.OfType(Of TextBox).Cast(Of Control).Concat(
                     fo.Controls.OfType(Of ComboBox).Where(Function(c) c.Text = "")).FirstOrDefault()
+                If left.Count > 0 AndAlso left.Peek() Is Nothing Then left.Dequeue() : fo.CancelButton.PerformClick() : Exit For
                 If field IsNot Nothing Then field.Text = left.Dequeue()
                 fo.AcceptButton.PerformClick()
                 Exit For

@@ -56,6 +56,14 @@ Public Class JobTests
             Assert.Equal({"oak01.far", "oak02", "bush", "dum", "sun", "mir", "sector"}, f.ListBox1.Items.Cast(Of String)())
             Assert.Equal(0, f.ListBox1.SelectedIndex)
             Assert.Equal(path, f.fn.Text)
+
+            ' Отмена в диалоге оставляет открытый файл, и правка пишется в него.
+            Using New Answers({Nothing})
+                f.ОткрытьToolStripMenuItem.PerformClick()
+            End Using
+            f.rb6.PerformClick()
+            Assert.Equal(CByte(4), Reread(path).Obj(0).Flag2)
+            Assert.Equal(path, f.fn.Text)
         End Using
     End Sub
 
@@ -87,14 +95,14 @@ Public Class JobTests
             Assert.Equal({5, 4}, {CInt(o.Dl_Im), CInt(o.Dl_Im_2)})
             Assert.Equal("pine7.near", f.ListBox1.Items(0))
 
-            ' Пустое имя оставляет имя, пустой подтип убирает подтип.
-            Using New Answers("", "")
+            ' Пустое имя и отмена в окне подтипа оставляют имя и подтип.
+            Using New Answers("", Nothing)
                 f.rename.PerformClick()
             End Using
             o = Reread(path).Obj(0)
-            Assert.Equal(CByte(0), o.Dl_Im_2)
-            Assert.Equal("pine7", o.Imya)
-            Assert.Equal("pine7", f.ListBox1.Items(0))
+            Assert.Equal({"pine7", "near"}, {o.Imya, o.Imya2})
+            Assert.Equal(CByte(4), o.Dl_Im_2)
+            Assert.Equal("pine7.near", f.ListBox1.Items(0))
 
             ' У объекта без подтипа подтип добавляется.
             f.ListBox1.SelectedIndex = 3
