@@ -667,7 +667,7 @@ Module _4DS_READER
                     ' This runs on every exit, including the GoTo and exceptions, so the file
                     ' handle is released. After the Close calls above, this second release does no
                     ' harm.
-                    DirectCast(FS, IDisposable).Dispose()
+                    FS.Dispose()
                 End If
             End Try
         Else

@@ -616,7 +616,7 @@ Module _4DS_SAVE
             ' Releases the file handle even when a write throws. Disposing an already closed
             ' FileStream does nothing.
             If writer IsNot Nothing Then
-                DirectCast(writer, IDisposable).Dispose()
+                writer.Dispose()
             End If
         End Try
 
