@@ -207,11 +207,11 @@ Module _4DS_READER
                     Dim bA(0) As Byte
                     bA(0) = s.Textura(i0).Nastroy1
                     txI1 = New BitArray(bA)
-                    ReDim bA(0) : bA(0) = s.Textura(i0).Nastroy2
+                    bA(0) = s.Textura(i0).Nastroy2
                     txI2 = New BitArray(bA)
-                    ReDim bA(0) : bA(0) = s.Textura(i0).Nastroy3
+                    bA(0) = s.Textura(i0).Nastroy3
                     txI3 = New BitArray(bA)
-                    ReDim bA(0) : bA(0) = s.Textura(i0).Nastroy4
+                    bA(0) = s.Textura(i0).Nastroy4
                     txI4 = New BitArray(bA)
 
                     ' BitArray numbers bits from the least significant end, so storing at 7 -

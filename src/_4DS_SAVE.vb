@@ -7,7 +7,6 @@ Module _4DS_SAVE
     ''' so it must be written out before the next call to z.
     ''' </summary>
     Private Function z(ByVal text As String) As Byte()
-        ReDim buff(-1)
         buff = System.Text.Encoding.Default.GetBytes(text)
         ' Forces the byte count to text.Length: extra encoded bytes are cut and missing ones are
         ' zero-filled. The stored length field must equal the string's length, or a reader loses
