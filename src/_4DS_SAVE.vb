@@ -4,9 +4,9 @@ Module _4DS_SAVE
     ''' <summary>
     ''' Returns the string's bytes in the system default code page, with no length prefix. The
     ''' length is written separately, as Dl_Im or Dl_Im_2. The result is the shared module buffer,
-    ''' so it must be written out before the next call to z.
+    ''' so it must be written out before the next call to NameBytes.
     ''' </summary>
-    Private Function z(ByVal text As String) As Byte()
+    Private Function NameBytes(ByVal text As String) As Byte()
         buff = System.Text.Encoding.Default.GetBytes(text)
         ' Forces the byte count to text.Length: extra encoded bytes are cut and missing ones are
         ' zero-filled. The stored length field must equal the string's length, or a reader loses
@@ -63,17 +63,17 @@ Module _4DS_SAVE
                 If _4DS_READER.bit(i, 2, 4) = 1 Then
                     BW.Write(File.Textura(i).Otraz.Plot)
                     BW.Write(File.Textura(i).Otraz.Dl_Im)
-                    BW.Write(z(File.Textura(i).Otraz.Imya))
+                    BW.Write(NameBytes(File.Textura(i).Otraz.Imya))
                 End If
 
                 BW.Write(File.Textura(i).Dl_Im)
-                BW.Write(z(File.Textura(i).Imya))
+                BW.Write(NameBytes(File.Textura(i).Imya))
 
                 ' The alf name is present only when bit(i, 3, 1) returns 1.
                 If _4DS_READER.bit(i, 3, 1) = 1 Then
 
                     BW.Write(File.Textura(i).alf.Dl_Im)
-                    BW.Write(z(File.Textura(i).alf.Imya))
+                    BW.Write(NameBytes(File.Textura(i).alf.Imya))
                 End If
                 ' The anim block is present only when bit(i, 3, 5) returns 1.
                 If _4DS_READER.bit(i, 3, 5) = 1 Then
@@ -129,13 +129,13 @@ Module _4DS_SAVE
                         BW.Write(File.Obj(j).Metka)
 
                         BW.Write(File.Obj(j).Dl_Im)
-                        BW.Write(z(File.Obj(j).Imya))
+                        BW.Write(NameBytes(File.Obj(j).Imya))
 
 
                         BW.Write(File.Obj(j).Dl_Im_2)
                         ' The length field is always written, but the name bytes only when it is
                         ' positive. A length of 0 is followed directly by the next field.
-                        If File.Obj(j).Dl_Im_2 > 0 Then BW.Write(z(File.Obj(j).Imya2))
+                        If File.Obj(j).Dl_Im_2 > 0 Then BW.Write(NameBytes(File.Obj(j).Imya2))
 
                         BW.Write(File.Obj(j).DEF.Scopy)
 
@@ -257,11 +257,11 @@ Module _4DS_SAVE
 
                         BW.Write(File.Obj(j).Metka)
                         BW.Write(File.Obj(j).Dl_Im)
-                        BW.Write(z(File.Obj(j).Imya))
+                        BW.Write(NameBytes(File.Obj(j).Imya))
 
                         BW.Write(File.Obj(j).Dl_Im_2)
 
-                        If File.Obj(j).Dl_Im_2 > 0 Then BW.Write(z(File.Obj(j).Imya2))
+                        If File.Obj(j).Dl_Im_2 > 0 Then BW.Write(NameBytes(File.Obj(j).Imya2))
 
 
                         BW.Write(File.Obj(j).GLOW.kolv_sec)
@@ -296,10 +296,10 @@ Module _4DS_SAVE
                         BW.Write(File.Obj(j).Metka)
 
                         BW.Write(File.Obj(j).Dl_Im)
-                        BW.Write(z(File.Obj(j).Imya))
+                        BW.Write(NameBytes(File.Obj(j).Imya))
 
                         BW.Write(File.Obj(j).Dl_Im_2)
-                        If File.Obj(j).Dl_Im_2 > 0 Then BW.Write(z(File.Obj(j).Imya2))
+                        If File.Obj(j).Dl_Im_2 > 0 Then BW.Write(NameBytes(File.Obj(j).Imya2))
 
                         BW.Write(File.Obj(j).BBRD.Scopy)
                         ' When Scopy is nonzero, only Scopy is written for this billboard. The
@@ -437,10 +437,10 @@ Module _4DS_SAVE
                         BW.Write(File.Obj(j).Metka)
 
                         BW.Write(File.Obj(j).Dl_Im)
-                        BW.Write(z(File.Obj(j).Imya))
+                        BW.Write(NameBytes(File.Obj(j).Imya))
 
                         BW.Write(File.Obj(j).Dl_Im_2)
-                        If File.Obj(j).Dl_Im_2 > 0 Then BW.Write(z(File.Obj(j).Imya2))
+                        If File.Obj(j).Dl_Im_2 > 0 Then BW.Write(NameBytes(File.Obj(j).Imya2))
 
 
                         ' Always exactly 30 nastr values, with no count stored in the file.
@@ -493,10 +493,10 @@ Module _4DS_SAVE
                     BW.Write(File.Obj(j).Metka)
 
                     BW.Write(File.Obj(j).Dl_Im)
-                    BW.Write(z(File.Obj(j).Imya))
+                    BW.Write(NameBytes(File.Obj(j).Imya))
 
                     BW.Write(File.Obj(j).Dl_Im_2)
-                    If File.Obj(j).Dl_Im_2 > 0 Then BW.Write(z(File.Obj(j).Imya2))
+                    If File.Obj(j).Dl_Im_2 > 0 Then BW.Write(NameBytes(File.Obj(j).Imya2))
 
                     BW.Write(File.Obj(j).DUM.minX)
                     BW.Write(File.Obj(j).DUM.minY)
@@ -526,10 +526,10 @@ Module _4DS_SAVE
                     BW.Write(File.Obj(j).Metka)
 
                     BW.Write(File.Obj(j).Dl_Im)
-                    BW.Write(z(File.Obj(j).Imya))
+                    BW.Write(NameBytes(File.Obj(j).Imya))
 
                     BW.Write(File.Obj(j).Dl_Im_2)
-                    If File.Obj(j).Dl_Im_2 > 0 Then BW.Write(z(File.Obj(j).Imya2))
+                    If File.Obj(j).Dl_Im_2 > 0 Then BW.Write(NameBytes(File.Obj(j).Imya2))
 
                     ' Always exactly 8 b8 values, with no count stored.
                     For xx As Byte = 0 To 7
